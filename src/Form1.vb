@@ -169,8 +169,13 @@ Public Class Form1
 
             ' Aspetta la fine del processo
             ffmpegProcess.WaitForExit()
+            ' An encoder that fails, on an unreadable input for example, writes no output for finale.
+            If ffmpegProcess.ExitCode <> 0 Then
+                Throw New Exception("ffmpeg è terminato con il codice " & ffmpegProcess.ExitCode)
+            End If
         Catch ex As Exception
-            MessageBox.Show("Errore durante la compressione: " & ex.Message)
+            ' Thrown on, so RunWorkerCompleted shows it in its e.Error branch and skips finale.
+            Throw New Exception("Errore durante la compressione: " & ex.Message, ex)
         Finally
             ' Assicurati che il processo sia terminato correttamente
             If ffmpegProcess IsNot Nothing Then

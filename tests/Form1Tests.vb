@@ -47,6 +47,12 @@ Public Class Form1Tests
             Assert.True(New FileInfo("out.mp4").Length > 0)
             Assert.Equal(100, reported.Max())
             Assert.Equal("100%", DirectCast(Member(form, "Label1"), Label).Text)
+
+            ' A file ffmpeg cannot read must end in an error, not in success and finale. Run apart,
+            ' so a message box shown on the way fails the wait instead of hanging the test.
+            File.WriteAllText("text.mp4", "no video")
+            Dim failing = Task.Run(Sub() DoWork(form, "text.mp4", "none.mp4"))
+            Assert.ThrowsAny(Of Exception)(Sub() failing.Wait(TimeSpan.FromSeconds(30)))
         End Using
     End Sub
 
