@@ -51,10 +51,8 @@ Public Class Form1
             openDialog.RestoreDirectory = True
 
             If openDialog.ShowDialog() = DialogResult.OK Then
-                Dim selectedFolder As String = openDialog.FileName
-                filei = selectedFolder
-                Dim fi As String = filei
-                Dim info As New IO.FileInfo(fi)
+                filei = openDialog.FileName
+                Dim info As New IO.FileInfo(filei)
                 Dim dimkb As Double = info.Length
                 ' Length is in bytes. For example, 5,242,880 / 1024 / 1024 = 5.00 MB.
                 Dim dimmb As Double = dimkb / 1024 / 1024
@@ -82,8 +80,7 @@ Public Class Form1
     End Sub
 
     Private Sub finale()
-        Dim fo As String = fileo
-        Dim infofin As New IO.FileInfo(fo)
+        Dim infofin As New IO.FileInfo(fileo)
         Dim dimocom As Double = infofin.Length
         Dim dimmbcom As Double = dimocom / 1024 / 1024
         Label5.Text = Math.Round(dimmbcom, 2) & " MB"
@@ -188,7 +185,7 @@ Public Class Form1
     Private Sub BackgroundWorker1_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         ' Aggiorna la progress bar
         ProgressBar1.Value = e.ProgressPercentage
-        Label1.Text = CStr(e.ProgressPercentage) & "%"
+        Label1.Text = e.ProgressPercentage & "%"
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
