@@ -53,9 +53,9 @@ Public Class Form1
             If openDialog.ShowDialog() = DialogResult.OK Then
                 filei = openDialog.FileName
                 Dim info As New IO.FileInfo(filei)
-                Dim dimkb As Double = info.Length
+                Dim dimbyte As Double = info.Length
                 ' Length is in bytes. For example, 5,242,880 / 1024 / 1024 = 5.00 MB.
-                Dim dimmb As Double = dimkb / 1024 / 1024
+                Dim dimmb As Double = dimbyte / 1024 / 1024
                 Label4.Text = Math.Round(dimmb, 2) & " MB"
             End If
         End Using
@@ -81,8 +81,8 @@ Public Class Form1
 
     Private Sub finale()
         Dim infofin As New IO.FileInfo(fileo)
-        Dim dimocom As Double = infofin.Length
-        Dim dimmbcom As Double = dimocom / 1024 / 1024
+        Dim dimbytecom As Double = infofin.Length
+        Dim dimmbcom As Double = dimbytecom / 1024 / 1024
         Label5.Text = Math.Round(dimmbcom, 2) & " MB"
     End Sub
 
